@@ -113,7 +113,7 @@ Public Class UCCNCplugin
         ' This is called when selecting "Configure" in the "Plugin manager" of UCCNC
         ' This displays the configuration window.
 
-        Dim myform As New ConfigForm
+        Dim myform As New SettingsForm
         myform.ShowDialog()
     End Sub
 
@@ -994,7 +994,7 @@ gecit:
                 If Microsoft.VisualBasic.Left(line, 4) <> "G00 " And Microsoft.VisualBasic.Left(line, 4) <> "G01 " And Microsoft.VisualBasic.Left(line, 4) <> "G02 " And Microsoft.VisualBasic.Left(line, 4) <> "G03 " And Microsoft.VisualBasic.Left(line, 4) <> "G81 " Then
                     output.Write(Chr(13) & Chr(10) & line)
 
-                    If InStr(line, "M06 ") <> 0 Then
+                    If InStr(line & " ", "M06 ") <> 0 Then
                         If myform.RadioAuto.Checked = True Then
                             output.Write(Chr(13) & Chr(10) & Chr(13) & Chr(10) & "(Auto zero tool begins here)")
                             output.Write(Chr(13) & Chr(10) & "M0")
