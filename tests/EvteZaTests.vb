@@ -48,7 +48,7 @@ Public Class EvteZaTests
         UCCNCplugin.filenaam = file
         UCCNCplugin.filedrop = True
         UCCNCplugin.openingfile()
-        WaitFor(Function() UCCNCplugin.myform.Ltp.Text.StartsWith("TotalPoints"))
+        WaitFor(Function() UCCNCplugin.myform.Ltp.Text.StartsWith("TotalPoints") AndAlso UCCNCplugin.myform.warning.Text = "")
     End Sub
 
     Private Function Send() As String
