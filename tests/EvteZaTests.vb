@@ -41,19 +41,17 @@ Public Class EvteZaTests
     End Sub
 
     ''' <summary>
-    ''' Drops a file on the preview and waits for it to be read.
+    ''' Drops a file on the preview; it is read when the drop returns.
     ''' </summary>
     Private Sub Drop(ByVal file As String)
         UCCNCplugin.myform.Ltp.Text = ""
         UCCNCplugin.filenaam = file
         UCCNCplugin.filedrop = True
         UCCNCplugin.openingfile()
-        WaitFor(Function() UCCNCplugin.myform.Ltp.Text.StartsWith("TotalPoints") AndAlso UCCNCplugin.myform.warning.Text = "")
     End Sub
 
     Private Function Send() As String
         UCCNCplugin.trans()
-        WaitFor(Function() Host.LoadedFile <> "")
         Return File.ReadAllText(Aca)
     End Function
 
@@ -114,8 +112,12 @@ Public Class EvteZaTests
     <Fact>
     Public Sub OpeningAJobMeasuresItAndBuildsTheGrid()
         Start(Settings)
+        Dim offThread As Boolean
+        AddHandler UCCNCplugin.myform.Ll.TextChanged, Sub() offThread = offThread Or UCCNCplugin.myform.Ll.InvokeRequired
         Drop(Job)
         Dim form As PluginForm = UCCNCplugin.myform
+        ' The job is read on the window's thread, and completely before sending is enabled.
+        Assert.False(offThread)
         Assert.Equal("EvteZa - " & Job, form.Text)
         Assert.Equal("Lines = " & Str(11), form.Ll.Text)
         ' The G03 arc from (25,0) to (25,10) around (25,5) reaches X 30.
@@ -211,6 +213,8 @@ Public Class EvteZaTests
         Assert.DoesNotContain("#52=", aca)
         ' X 25 on Y 0 lies halfway between the points 102 (Z -0.2) and 103 (Z -0.3).
         Assert.Contains("#50=[-0.2+0.5*-0.3-0.5*-0.2]-0+-1" & vbCrLf & "G01 X25 Y0 Z#50", aca)
+        ' The hole at X 5 Y 5 is drilled to the job's Z -2 below the surface there.
+        Assert.Contains("#50=[-0.4+0.5*-0.5-0.5*-0.4]-0+-2" & vbCrLf & "G00 Z15", aca)
     End Sub
 
     <Fact>

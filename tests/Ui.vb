@@ -62,16 +62,4 @@ Module Ui
     Public Sub Press(ByVal control As Control)
         GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(control, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
     End Sub
-
-    ''' <summary>
-    ''' Lets the window's thread work until done is true.
-    ''' </summary>
-    Public Sub WaitFor(ByVal done As Func(Of Boolean))
-        Dim limit As Date = Date.Now.AddSeconds(20)
-        Do Until done() OrElse Date.Now > limit
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-        Assert.True(done(), "timed out")
-    End Sub
 End Module

@@ -314,6 +314,7 @@ Public Class UCCNCplugin
                 Next
             End If
         Next
+        ts.Close()
 
 
         myform.PictureBox2.Image = pmijnbmp
@@ -347,6 +348,7 @@ Public Class UCCNCplugin
 ' Any failure while loading lands here. Resetting TextBox1 to "none" makes openingfile refuse to
 ' continue until a file is chosen.
 errhandle:
+        If ts IsNot Nothing Then ts.Close()
         myform.TextBox1.Text = "none"
         MsgBox("wrong file")
     End Sub
@@ -392,9 +394,9 @@ errhandle:
     End Sub
 
     Public Shared Sub duzenle()
-        ' duzen runs on its own thread; duzenle returns at once.
-        Dim ThDuzen As New System.Threading.Thread(AddressOf duzen)
-        ThDuzen.Start()
+        ' duzen sets the form's controls and draws on the shared bitmaps, so it runs on the form's
+        ' thread, and openingfile enables the send button only once the job is read.
+        duzen()
     End Sub
 
 
@@ -845,6 +847,7 @@ gecit:
         pink.Dispose()
         green.Dispose()
         red.Dispose()
+        yel.Dispose()
         myform.PictureBox1.Image = mijnbmp
 
         ' drawdots must run after this. It uses factor, the p transform set above and the padded
@@ -858,8 +861,9 @@ gecit:
 
     Public Shared Sub trans()
         writeini()
-        Dim ThTrans As New System.Threading.Thread(AddressOf transfer)
-        ThTrans.Start()
+        ' transfer sets the form's controls and reads what duzen built, so it runs on the form's
+        ' thread too.
+        transfer()
     End Sub
 
     Public Shared Sub transfer()
@@ -1077,7 +1081,7 @@ gecit:
                             ' the heights are known now, so the numbers are written out.
                             var52 = Math.Round(digitizedata(A, 2) + Math.Round(z, 4) * digitizedata(C, 2) - Math.Round(z, 4) * digitizedata(A, 2), 4)
                             var51 = Math.Round(digitizedata(B, 2) + Math.Round(z, 4) * digitizedata(D, 2) - Math.Round(z, 4) * digitizedata(B, 2), 4)
-                            output.Write(Chr(13) & Chr(10) & "#50=[" & var52 & "+" & Math.Round(x, 4) & "*" & var51 & "-" & Math.Round(x, 4) & "*" & var52 & "]-" & myform.Vtzh.Text & "+" & vtc)
+                            output.Write(Chr(13) & Chr(10) & "#50=[" & var52 & "+" & Math.Round(x, 4) & "*" & var51 & "-" & Math.Round(x, 4) & "*" & var52 & "]-" & myform.Vtzh.Text & "+" & z3)
                         Else
                             ' Without a digitize file the heights exist only after probing runs.
                             ' The same formula is therefore written with #A, #B, #C and #D, for
