@@ -69,8 +69,8 @@ Partial Class PluginForm
 
     ''' <summary>
     ''' Runs off the UI thread. It sets LoopStop, then polls every 10 ms with no timeout until
-    ''' PluginMain stops reporting LoopWorking. Only then does it set MustClose and close again, so
-    ''' the saving branch of FormClosing runs.
+    ''' PluginMain stops reporting LoopWorking. Only then does it set MustClose and close again on
+    ''' the form's thread, so the saving branch of FormClosing runs.
     ''' </summary>
     Public Sub Closeform()
         PluginMain.LoopStop = True
@@ -78,7 +78,7 @@ Partial Class PluginForm
             Threading.Thread.Sleep(10)
         Loop
         MustClose = True
-        Me.Close()
+        Me.BeginInvoke(New MethodInvoker(AddressOf Close))
     End Sub
 
     Private Sub SaveAndClose()
@@ -130,6 +130,7 @@ Partial Class PluginForm
             hiv(parstr)
         Else
             tbStatus.AppendText("Only expression allowed" & vbCrLf)
+            HasResult = False
         End If
     End Sub
 
