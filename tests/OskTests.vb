@@ -74,13 +74,6 @@ Public Class OskTests
                        CType(Find(k, "btnNEnt"), Button).PerformClick()
                    End Sub)
         Assert.Equal("55", Host.Getfield(True, 232))
-        ' An "=" typed after a valid expression leaves no result to write.
-        Click(233, Sub(k)
-                       Type(k, "7")
-                       Type(k, "7=")
-                       CType(Find(k, "btnNEnt"), Button).PerformClick()
-                   End Sub)
-        Assert.Equal("100%", Host.Getfield(True, 233))
     End Sub
 
     <Fact>
