@@ -15,12 +15,12 @@ Public Class PluginForm
     ''' The whole value is selected so that typing replaces it. The control minimum is 2 and the
     ''' default is 10.
     ''' </summary>
-    Private Sub Vpcx_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Vpsx.Click
+    Private Sub Vpsx_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Vpsx.Click
         Vpsx.Select(0, Vpsx.Value.ToString.Length)
         valuechanged()
 
     End Sub
-    Private Sub Vpcy_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Vpsy.Click
+    Private Sub Vpsy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Vpsy.Click
         Vpsy.Select(0, Vpsy.Value.ToString.Length)
 
         valuechanged()
@@ -83,54 +83,53 @@ Public Class PluginForm
 
     End Sub
 
-    Private Sub Vpsx_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Vpsx.KeyDown
-        ' KeyCode 13 is Enter. It is suppressed so the key is not passed on, and the grid is
-        ' redrawn at once.
-        If (e.KeyCode = 13) Then
+    Private Sub Vpsx_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Vpsx.KeyDown
+        ' Enter is suppressed so the key is not passed on, and the grid is redrawn at once.
+        If (e.KeyCode = Keys.Enter) Then
 
             e.SuppressKeyPress = True
             UCCNCplugin.drawdots()
 
         End If
     End Sub
-    Private Sub Vpsy_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Vpsy.KeyDown
-        If (e.KeyCode = 13) Then
+    Private Sub Vpsy_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Vpsy.KeyDown
+        If (e.KeyCode = Keys.Enter) Then
 
             e.SuppressKeyPress = True
             UCCNCplugin.drawdots()
 
         End If
     End Sub
-    Private Sub Vtzh_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Vtzh.KeyDown
-        If (e.KeyCode = 13) Then
+    Private Sub Vtzh_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Vtzh.KeyDown
+        If (e.KeyCode = Keys.Enter) Then
 
             e.SuppressKeyPress = True
 
         End If
     End Sub
-    Private Sub Vpc_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
-        If (e.KeyCode = 13) Then
+    Private Sub Vpc_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+        If (e.KeyCode = Keys.Enter) Then
 
             e.SuppressKeyPress = True
 
         End If
     End Sub
-    Private Sub Vpd_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
-        If (e.KeyCode = 13) Then
+    Private Sub Vpd_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+        If (e.KeyCode = Keys.Enter) Then
 
             e.SuppressKeyPress = True
 
         End If
     End Sub
-    Private Sub Vsl_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
-        If (e.KeyCode = 13) Then
+    Private Sub Vsl_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+        If (e.KeyCode = Keys.Enter) Then
 
             e.SuppressKeyPress = True
 
         End If
     End Sub
-    Private Sub Vzfeed_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
-        If (e.KeyCode = 13) Then
+    Private Sub Vzfeed_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+        If (e.KeyCode = Keys.Enter) Then
 
             e.SuppressKeyPress = True
 
