@@ -2,7 +2,6 @@ Imports System
 Imports System.Windows.Forms
 Imports System.ComponentModel
 Imports System.Drawing
-Imports System.Array
 Public Class PluginForm
 
     Public Shared inifile As String

@@ -1,6 +1,5 @@
 Imports Plugininterface
 Imports System.IO
-Imports System.Threading
 Imports System.Drawing.Drawing2D
 
 
