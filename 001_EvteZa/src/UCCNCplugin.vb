@@ -74,7 +74,7 @@ Public Class UCCNCplugin
     ''' </summary>
     Public Shared pmijnbmp As New Bitmap(806, 556)
     Public Shared p As Graphics = Graphics.FromImage(pmijnbmp)
-    Public Shared pedpen As New Pen(Color.Red)
+    Public Shared redpen As New Pen(Color.Red)
     ''' <summary>
     ''' These are integer settings loaded from and saved to the ini file in writeini order. vpc is
     ''' where each probe starts, vpd the probe target, vzfeed the probe feed, vsl the longest feed
@@ -283,7 +283,7 @@ Public Class UCCNCplugin
         ts = New System.IO.StreamReader(OFD.FileName)
 
         p.Clear(Color.Transparent)
-        pedpen.Width = 2
+        redpen.Width = 2
 
         For dots = 0 To width - 1
             ' dots / 2 = dots \ 2 holds for even rows. The file is in serpentine order: even rows
@@ -297,7 +297,7 @@ Public Class UCCNCplugin
 
                     digitizedata(thepoint, 0) = Val(Replace(Coord(0), "X", "")) : digitizedata(thepoint, 1) = Val(Replace(Coord(1), "Y", "")) : digitizedata(thepoint, 2) = Val(Replace(Coord(2), "Z", ""))
 
-                    p.DrawEllipse(pedpen, digitizedata(thepoint, 0) * factor - 2, digitizedata(thepoint, 1) * factor - 2, 4, 4)
+                    p.DrawEllipse(redpen, digitizedata(thepoint, 0) * factor - 2, digitizedata(thepoint, 1) * factor - 2, 4, 4)
 
                 Next
             Else
@@ -308,7 +308,7 @@ Public Class UCCNCplugin
 
                     digitizedata(thepoint, 0) = Val(Replace(Coord(0), "X", "")) : digitizedata(thepoint, 1) = Val(Replace(Coord(1), "Y", "")) : digitizedata(thepoint, 2) = Val(Replace(Coord(2), "Z", ""))
 
-                    p.DrawEllipse(pedpen, digitizedata(thepoint, 0) * factor - 2, digitizedata(thepoint, 1) * factor - 2, 4, 4)
+                    p.DrawEllipse(redpen, digitizedata(thepoint, 0) * factor - 2, digitizedata(thepoint, 1) * factor - 2, 4, 4)
 
                 Next
             End If
@@ -355,7 +355,7 @@ errhandle:
     Public Shared Sub drawdots()
 
         p.Clear(Color.Transparent)
-        pedpen.Width = 2
+        redpen.Width = 2
         xpoint = xp * factor
         ypoint = yp * factor
 
@@ -379,7 +379,7 @@ errhandle:
             ypoint = ycoord * factor
             For xcoord As Double = xn To xp + 0.02 Step xspace
                 xpoint = xcoord * factor
-                p.DrawEllipse(pedpen, xpoint - 2, ypoint - 2, 4, 4)
+                p.DrawEllipse(redpen, xpoint - 2, ypoint - 2, 4, 4)
                 interpol(tpx, tpy, 0) = Math.Round(xcoord, 4) : interpol(tpx, tpy, 1) = Math.Round(ycoord, 4) : interpol(tpx, tpy, 2) = vari
                 tpx = tpx + 1
                 vari = vari + 1
