@@ -2,15 +2,15 @@ Imports System.ComponentModel
 
 Public Class SettingsForm
     Private Sub SettingsForm_Closing(sender As Object, e As CancelEventArgs) Handles MyBase.Closing
-        ' CInt rounds each value, but all these controls show no decimal places, so the values are
-        ' already whole.
-        UCCNCplugin.vpc = CInt(Vpc.Value)
-        UCCNCplugin.vpd = CInt(Vpd.Value)
-        UCCNCplugin.vzfeed = CInt(Vzfeed.Value)
-        UCCNCplugin.vsl = CInt(Vsl.Value)
-        UCCNCplugin.vta = CInt(Vta.Value)
-        UCCNCplugin.vts = CInt(Vts.Value)
-        UCCNCplugin.vtc = CInt(Vtc.Value)
+        ' Each value is rounded to a whole number, but all these controls show no decimal places, so
+        ' the values are already whole.
+        UCCNCplugin.vpc = Vpc.Value
+        UCCNCplugin.vpd = Vpd.Value
+        UCCNCplugin.vzfeed = Vzfeed.Value
+        UCCNCplugin.vsl = Vsl.Value
+        UCCNCplugin.vta = Vta.Value
+        UCCNCplugin.vts = Vts.Value
+        UCCNCplugin.vtc = Vtc.Value
     End Sub
 
     Private Sub SettingsForm_Load(sender As Object, e As EventArgs) Handles Me.Load
