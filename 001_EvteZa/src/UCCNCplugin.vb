@@ -426,8 +426,8 @@ errhandle:
         For Each Line As String In duzenlearray
             ' The loop puts a space before every letter A to Z, so "G1X10Y5" becomes "G1 X10 Y5".
             ' Everything from "(" onward is copied as is.
-            Line = Replace(Line, Chr(10), "")
-            Line = Replace(Line, Chr(13), "")
+            Line = Replace(Line, vbLf, "")
+            Line = Replace(Line, vbCr, "")
             Line = Replace(Line, "  ", " ")
             Line = Trim(Line)
             Line = Line.ToUpper
@@ -989,27 +989,27 @@ gecit:
             vary = 0
             ilkkez = 0
             For Each line As String In lijnenarray
-                line = Replace(line, Chr(13), "")
-                line = Replace(line, Chr(10), "")
+                line = Replace(line, vbCr, "")
+                line = Replace(line, vbLf, "")
                 line = Trim(line)
                 ' Lines without a motion word are copied. A tool change (M06) also gets a pause
                 ' and a re-zero sequence after it.
                 If Microsoft.VisualBasic.Left(line, 4) <> "G00 " And Microsoft.VisualBasic.Left(line, 4) <> "G01 " And Microsoft.VisualBasic.Left(line, 4) <> "G02 " And Microsoft.VisualBasic.Left(line, 4) <> "G03 " And Microsoft.VisualBasic.Left(line, 4) <> "G81 " Then
-                    output.Write(Chr(13) & Chr(10) & line)
+                    output.Write(vbCrLf & line)
 
                     If InStr(line & " ", "M06 ") <> 0 Then
                         If myform.RadioAuto.Checked = True Then
-                            output.Write(Chr(13) & Chr(10) & Chr(13) & Chr(10) & "(Auto zero tool begins here)")
-                            output.Write(Chr(13) & Chr(10) & "M0")
-                            output.Write(Chr(13) & Chr(10) & "G00 X" & myform.Vxp.Text & " Y" & myform.Vyp.Text)
-                            output.Write(Chr(13) & Chr(10) & "G31 Z" & vpd & " F" & vzfeed)
-                            output.Write(Chr(13) & Chr(10) & "G92 Z0")
+                            output.Write(vbCrLf & vbCrLf & "(Auto zero tool begins here)")
+                            output.Write(vbCrLf & "M0")
+                            output.Write(vbCrLf & "G00 X" & myform.Vxp.Text & " Y" & myform.Vyp.Text)
+                            output.Write(vbCrLf & "G31 Z" & vpd & " F" & vzfeed)
+                            output.Write(vbCrLf & "G92 Z0")
 
-                            output.Write(Chr(13) & Chr(10) & "G00 Z" & vpc)
-                            output.Write(Chr(13) & Chr(10) & "M0")
+                            output.Write(vbCrLf & "G00 Z" & vpc)
+                            output.Write(vbCrLf & "M0")
                         Else
-                            output.Write(Chr(13) & Chr(10) & Chr(13) & Chr(10) & "(If necessary zero the tool now)")
-                            output.Write(Chr(13) & Chr(10) & "M0")
+                            output.Write(vbCrLf & vbCrLf & "(If necessary zero the tool now)")
+                            output.Write(vbCrLf & "M0")
                         End If
                     End If
 
@@ -1080,23 +1080,23 @@ gecit:
                             ' the heights are known now, so the numbers are written out.
                             var52 = Math.Round(digitizedata(A, 2) + Math.Round(z, 4) * digitizedata(C, 2) - Math.Round(z, 4) * digitizedata(A, 2), 4)
                             var51 = Math.Round(digitizedata(B, 2) + Math.Round(z, 4) * digitizedata(D, 2) - Math.Round(z, 4) * digitizedata(B, 2), 4)
-                            output.Write(Chr(13) & Chr(10) & "#50=[" & var52 & "+" & Math.Round(x, 4) & "*" & var51 & "-" & Math.Round(x, 4) & "*" & var52 & "]-" & myform.Vtzh.Text & "+" & z3)
+                            output.Write(vbCrLf & "#50=[" & var52 & "+" & Math.Round(x, 4) & "*" & var51 & "-" & Math.Round(x, 4) & "*" & var52 & "]-" & myform.Vtzh.Text & "+" & z3)
                         Else
                             ' Without a digitize file the heights exist only after probing runs.
                             ' The same formula is therefore written with #A, #B, #C and #D, for
                             ' the controller to evaluate at run time.
-                            output.Write(Chr(13) & Chr(10) & "#52=[#" & A & "+" & Math.Round(z, 4) & "*#" & C & "-" & Math.Round(z, 4) & "*#" & A & "]")
-                            output.Write(Chr(13) & Chr(10) & "#51=[#" & B & "+" & Math.Round(z, 4) & "*#" & D & "-" & Math.Round(z, 4) & "*#" & B & "]")
-                            output.Write(Chr(13) & Chr(10) & "#50=[#52+" & Math.Round(x, 4) & "*#51-" & Math.Round(x, 4) & "*#52]-" & myform.Vtzh.Text & "+" & z3)
+                            output.Write(vbCrLf & "#52=[#" & A & "+" & Math.Round(z, 4) & "*#" & C & "-" & Math.Round(z, 4) & "*#" & A & "]")
+                            output.Write(vbCrLf & "#51=[#" & B & "+" & Math.Round(z, 4) & "*#" & D & "-" & Math.Round(z, 4) & "*#" & B & "]")
+                            output.Write(vbCrLf & "#50=[#52+" & Math.Round(x, 4) & "*#51-" & Math.Round(x, 4) & "*#52]-" & myform.Vtzh.Text & "+" & z3)
                         End If
                         ' Vtzh.Text is a string, so VB converts it to a number for the
                         ' subtraction.
-                        output.Write(Chr(13) & Chr(10) & "G00 Z" & vta - myform.Vtzh.Text)
-                        output.Write(Chr(13) & Chr(10) & "G00 X" & Trim(Str(varx)) & " Y" & Trim(Str(vary)))
+                        output.Write(vbCrLf & "G00 Z" & vta - myform.Vtzh.Text)
+                        output.Write(vbCrLf & "G00 X" & Trim(Str(varx)) & " Y" & Trim(Str(vary)))
                         ' The expression reduces to vtc. Example: vta 5, Vtzh 1, vtc 2 gives 5 - 1
                         ' - (5 - 1 - 2) = 2.
-                        output.Write(Chr(13) & Chr(10) & "G00 Z" & vta - myform.Vtzh.Text - (vta - myform.Vtzh.Text - vtc))
-                        output.Write(Chr(13) & Chr(10) & "G81 X" & Trim(Str(varx)) & " Y" & Trim(Str(vary)) & " Z#50 F" & Trim(Str(xei)))
+                        output.Write(vbCrLf & "G00 Z" & vta - myform.Vtzh.Text - (vta - myform.Vtzh.Text - vtc))
+                        output.Write(vbCrLf & "G81 X" & Trim(Str(varx)) & " Y" & Trim(Str(vary)) & " Z#50 F" & Trim(Str(xei)))
 
                     End If
 
@@ -1104,7 +1104,7 @@ gecit:
                     ' tool zero height; other words are copied unchanged.
                     If x3 = 0 Then
                         If z2 = 1 Then
-                            output.Write(Chr(13) & Chr(10))
+                            output.Write(vbCrLf)
                             For z1 = 0 To lijnarray.Length - 1
                                 If Microsoft.VisualBasic.Left(lijnarray(z1), 1) = "Z" Then
                                     output.Write("Z")
@@ -1116,7 +1116,7 @@ gecit:
                                 End If
                             Next
                         Else
-                            output.Write(Chr(13) & Chr(10) & line)
+                            output.Write(vbCrLf & line)
                         End If
 
 
@@ -1159,13 +1159,13 @@ gecit:
                             If myform.use.Checked = True Then
                                 var52 = Math.Round(digitizedata(A, 2) + Math.Round(z, 4) * digitizedata(C, 2) - Math.Round(z, 4) * digitizedata(A, 2), 4)
                                 var51 = Math.Round(digitizedata(B, 2) + Math.Round(z, 4) * digitizedata(D, 2) - Math.Round(z, 4) * digitizedata(B, 2), 4)
-                                output.Write(Chr(13) & Chr(10) & "#50=[" & var52 & "+" & Math.Round(x, 4) & "*" & var51 & "-" & Math.Round(x, 4) & "*" & var52 & "]-" & myform.Vtzh.Text & "+" & vtc)
+                                output.Write(vbCrLf & "#50=[" & var52 & "+" & Math.Round(x, 4) & "*" & var51 & "-" & Math.Round(x, 4) & "*" & var52 & "]-" & myform.Vtzh.Text & "+" & vtc)
                             Else
-                                output.Write(Chr(13) & Chr(10) & "#52=[#" & A & "+" & Math.Round(z, 4) & "*#" & C & "-" & Math.Round(z, 4) & "*#" & A & "]")
-                                output.Write(Chr(13) & Chr(10) & "#51=[#" & B & "+" & Math.Round(z, 4) & "*#" & D & "-" & Math.Round(z, 4) & "*#" & B & "]")
-                                output.Write(Chr(13) & Chr(10) & "#50=[#52+" & Math.Round(x, 4) & "*#51-" & Math.Round(x, 4) & "*#52]-" & myform.Vtzh.Text - vtc)
+                                output.Write(vbCrLf & "#52=[#" & A & "+" & Math.Round(z, 4) & "*#" & C & "-" & Math.Round(z, 4) & "*#" & A & "]")
+                                output.Write(vbCrLf & "#51=[#" & B & "+" & Math.Round(z, 4) & "*#" & D & "-" & Math.Round(z, 4) & "*#" & B & "]")
+                                output.Write(vbCrLf & "#50=[#52+" & Math.Round(x, 4) & "*#51-" & Math.Round(x, 4) & "*#52]-" & myform.Vtzh.Text - vtc)
                             End If
-                            output.Write(Chr(13) & Chr(10) & "G00 Z#50")
+                            output.Write(vbCrLf & "G00 Z#50")
                             zapirt = False
                         End If
                         ' Feed moves longer than vsl are split. Example: from (0,0) to (25,0) with
@@ -1217,21 +1217,21 @@ gecit:
                                 If myform.use.Checked = True Then
                                     var52 = Math.Round(digitizedata(A, 2) + Math.Round(z, 4) * digitizedata(C, 2) - Math.Round(z, 4) * digitizedata(A, 2), 4)
                                     var51 = Math.Round(digitizedata(B, 2) + Math.Round(z, 4) * digitizedata(D, 2) - Math.Round(z, 4) * digitizedata(B, 2), 4)
-                                    output.Write(Chr(13) & Chr(10) & "#50=[" & var52 & "+" & Math.Round(x, 4) & "*" & var51 & "-" & Math.Round(x, 4) & "*" & var52 & "]-" & myform.Vtzh.Text & "+" & z3)
+                                    output.Write(vbCrLf & "#50=[" & var52 & "+" & Math.Round(x, 4) & "*" & var51 & "-" & Math.Round(x, 4) & "*" & var52 & "]-" & myform.Vtzh.Text & "+" & z3)
                                 Else
-                                    output.Write(Chr(13) & Chr(10) & "#52=[#" & A & "+" & Math.Round(z, 4) & "*#" & C & "-" & Math.Round(z, 4) & "*#" & A & "]")
-                                    output.Write(Chr(13) & Chr(10) & "#51=[#" & B & "+" & Math.Round(z, 4) & "*#" & D & "-" & Math.Round(z, 4) & "*#" & B & "]")
-                                    output.Write(Chr(13) & Chr(10) & "#50=[#52+" & Math.Round(x, 4) & "*#51-" & Math.Round(x, 4) & "*#52]-" & myform.Vtzh.Text & "+" & z3)
+                                    output.Write(vbCrLf & "#52=[#" & A & "+" & Math.Round(z, 4) & "*#" & C & "-" & Math.Round(z, 4) & "*#" & A & "]")
+                                    output.Write(vbCrLf & "#51=[#" & B & "+" & Math.Round(z, 4) & "*#" & D & "-" & Math.Round(z, 4) & "*#" & B & "]")
+                                    output.Write(vbCrLf & "#50=[#52+" & Math.Round(x, 4) & "*#51-" & Math.Round(x, 4) & "*#52]-" & myform.Vtzh.Text & "+" & z3)
                                 End If
 
 
                                 ' The F word is emitted only on the first move written for this
                                 ' line. feedflag is then cleared so later pieces stay modal.
                                 If feedflag = 1 Then
-                                    output.Write(Chr(13) & Chr(10) & "G01 X" & xstop & " Y" & ystop & " Z#50 F" & Trim(Str(xei)))
+                                    output.Write(vbCrLf & "G01 X" & xstop & " Y" & ystop & " Z#50 F" & Trim(Str(xei)))
                                     feedflag = 0
                                 Else
-                                    output.Write(Chr(13) & Chr(10) & "G01 X" & xstop & " Y" & ystop & " Z#50")
+                                    output.Write(vbCrLf & "G01 X" & xstop & " Y" & ystop & " Z#50")
                                 End If
                             Next
                             varx = xstart : vary = ystart
@@ -1269,18 +1269,18 @@ gecit:
                         If myform.use.Checked = True Then
                             var52 = Math.Round(digitizedata(A, 2) + Math.Round(z, 4) * digitizedata(C, 2) - Math.Round(z, 4) * digitizedata(A, 2), 4)
                             var51 = Math.Round(digitizedata(B, 2) + Math.Round(z, 4) * digitizedata(D, 2) - Math.Round(z, 4) * digitizedata(B, 2), 4)
-                            output.Write(Chr(13) & Chr(10) & "#50=[" & var52 & "+" & Math.Round(x, 4) & "*" & var51 & "-" & Math.Round(x, 4) & "*" & var52 & "]-" & myform.Vtzh.Text & "+" & z3)
+                            output.Write(vbCrLf & "#50=[" & var52 & "+" & Math.Round(x, 4) & "*" & var51 & "-" & Math.Round(x, 4) & "*" & var52 & "]-" & myform.Vtzh.Text & "+" & z3)
                         Else
-                            output.Write(Chr(13) & Chr(10) & "#52=[#" & A & "+" & Math.Round(z, 4) & "*#" & C & "-" & Math.Round(z, 4) & "*#" & A & "]")
-                            output.Write(Chr(13) & Chr(10) & "#51=[#" & B & "+" & Math.Round(z, 4) & "*#" & D & "-" & Math.Round(z, 4) & "*#" & B & "]")
-                            output.Write(Chr(13) & Chr(10) & "#50=[#52+" & Math.Round(x, 4) & "*#51-" & Math.Round(x, 4) & "*#52]-" & myform.Vtzh.Text & "+" & z3)
+                            output.Write(vbCrLf & "#52=[#" & A & "+" & Math.Round(z, 4) & "*#" & C & "-" & Math.Round(z, 4) & "*#" & A & "]")
+                            output.Write(vbCrLf & "#51=[#" & B & "+" & Math.Round(z, 4) & "*#" & D & "-" & Math.Round(z, 4) & "*#" & B & "]")
+                            output.Write(vbCrLf & "#50=[#52+" & Math.Round(x, 4) & "*#51-" & Math.Round(x, 4) & "*#52]-" & myform.Vtzh.Text & "+" & z3)
                         End If
 
                         If feedflag = 1 Then
-                            output.Write(Chr(13) & Chr(10) & "G01 X" & Trim(Str(varx)) & " Y" & Trim(Str(vary)) & " Z#50 F" & Trim(Str(xei)))
+                            output.Write(vbCrLf & "G01 X" & Trim(Str(varx)) & " Y" & Trim(Str(vary)) & " Z#50 F" & Trim(Str(xei)))
                             feedflag = 0
                         Else
-                            output.Write(Chr(13) & Chr(10) & "G01 X" & Trim(Str(varx)) & " Y" & Trim(Str(vary)) & " Z#50")
+                            output.Write(vbCrLf & "G01 X" & Trim(Str(varx)) & " Y" & Trim(Str(vary)) & " Z#50")
                         End If
                     End If
 
@@ -1352,18 +1352,18 @@ gecit:
                                 If myform.use.Checked = True Then
                                     var52 = Math.Round(digitizedata(A, 2) + Math.Round(z, 4) * digitizedata(C, 2) - Math.Round(z, 4) * digitizedata(A, 2), 4)
                                     var51 = Math.Round(digitizedata(B, 2) + Math.Round(z, 4) * digitizedata(D, 2) - Math.Round(z, 4) * digitizedata(B, 2), 4)
-                                    output.Write(Chr(13) & Chr(10) & "#50=[" & var52 & "+" & Math.Round(x, 4) & "*" & var51 & "-" & Math.Round(x, 4) & "*" & var52 & "]-" & myform.Vtzh.Text & "+" & z3)
+                                    output.Write(vbCrLf & "#50=[" & var52 & "+" & Math.Round(x, 4) & "*" & var51 & "-" & Math.Round(x, 4) & "*" & var52 & "]-" & myform.Vtzh.Text & "+" & z3)
                                 Else
-                                    output.Write(Chr(13) & Chr(10) & "#52=[#" & A & "+" & Math.Round(z, 4) & "*#" & C & "-" & Math.Round(z, 4) & "*#" & A & "]")
-                                    output.Write(Chr(13) & Chr(10) & "#51=[#" & B & "+" & Math.Round(z, 4) & "*#" & D & "-" & Math.Round(z, 4) & "*#" & B & "]")
-                                    output.Write(Chr(13) & Chr(10) & "#50=[#52+" & Math.Round(x, 4) & "*#51-" & Math.Round(x, 4) & "*#52]-" & myform.Vtzh.Text & "+" & z3)
+                                    output.Write(vbCrLf & "#52=[#" & A & "+" & Math.Round(z, 4) & "*#" & C & "-" & Math.Round(z, 4) & "*#" & A & "]")
+                                    output.Write(vbCrLf & "#51=[#" & B & "+" & Math.Round(z, 4) & "*#" & D & "-" & Math.Round(z, 4) & "*#" & B & "]")
+                                    output.Write(vbCrLf & "#50=[#52+" & Math.Round(x, 4) & "*#51-" & Math.Round(x, 4) & "*#52]-" & myform.Vtzh.Text & "+" & z3)
                                 End If
 
                                 If feedflag = 1 Then
-                                    output.Write(Chr(13) & Chr(10) & "G02 X" & Trim(Str(nx)) & " Y" & Trim(Str(ny)) & " I" & Trim(Str(beforex)) & " J" & Trim(Str(beforey)) & " Z#50 F" & Trim(Str(xei)))
+                                    output.Write(vbCrLf & "G02 X" & Trim(Str(nx)) & " Y" & Trim(Str(ny)) & " I" & Trim(Str(beforex)) & " J" & Trim(Str(beforey)) & " Z#50 F" & Trim(Str(xei)))
                                     feedflag = 0
                                 Else
-                                    output.Write(Chr(13) & Chr(10) & "G02 X" & Trim(Str(nx)) & " Y" & Trim(Str(ny)) & " I" & Trim(Str(beforex)) & " J" & Trim(Str(beforey)) & " Z#50")
+                                    output.Write(vbCrLf & "G02 X" & Trim(Str(nx)) & " Y" & Trim(Str(ny)) & " I" & Trim(Str(beforex)) & " J" & Trim(Str(beforey)) & " Z#50")
                                 End If
                             End If
                             xlast = nx
@@ -1431,18 +1431,18 @@ gecit:
                                 If myform.use.Checked = True Then
                                     var52 = Math.Round(digitizedata(A, 2) + Math.Round(z, 4) * digitizedata(C, 2) - Math.Round(z, 4) * digitizedata(A, 2), 4)
                                     var51 = Math.Round(digitizedata(B, 2) + Math.Round(z, 4) * digitizedata(D, 2) - Math.Round(z, 4) * digitizedata(B, 2), 4)
-                                    output.Write(Chr(13) & Chr(10) & "#50=[" & var52 & "+" & Math.Round(x, 4) & "*" & var51 & "-" & Math.Round(x, 4) & "*" & var52 & "]-" & myform.Vtzh.Text & "+" & z3)
+                                    output.Write(vbCrLf & "#50=[" & var52 & "+" & Math.Round(x, 4) & "*" & var51 & "-" & Math.Round(x, 4) & "*" & var52 & "]-" & myform.Vtzh.Text & "+" & z3)
                                 Else
-                                    output.Write(Chr(13) & Chr(10) & "#52=[#" & A & "+" & Math.Round(z, 4) & "*#" & C & "-" & Math.Round(z, 4) & "*#" & A & "]")
-                                    output.Write(Chr(13) & Chr(10) & "#51=[#" & B & "+" & Math.Round(z, 4) & "*#" & D & "-" & Math.Round(z, 4) & "*#" & B & "]")
-                                    output.Write(Chr(13) & Chr(10) & "#50=[#52+" & Math.Round(x, 4) & "*#51-" & Math.Round(x, 4) & "*#52]-" & myform.Vtzh.Text & "+" & z3)
+                                    output.Write(vbCrLf & "#52=[#" & A & "+" & Math.Round(z, 4) & "*#" & C & "-" & Math.Round(z, 4) & "*#" & A & "]")
+                                    output.Write(vbCrLf & "#51=[#" & B & "+" & Math.Round(z, 4) & "*#" & D & "-" & Math.Round(z, 4) & "*#" & B & "]")
+                                    output.Write(vbCrLf & "#50=[#52+" & Math.Round(x, 4) & "*#51-" & Math.Round(x, 4) & "*#52]-" & myform.Vtzh.Text & "+" & z3)
                                 End If
 
                                 If feedflag = 1 Then
-                                    output.Write(Chr(13) & Chr(10) & "G03 X" & Trim(Str(nx)) & " Y" & Trim(Str(ny)) & " I" & Trim(Str(afterx)) & " J" & Trim(Str(aftery)) & " Z#50 F" & Trim(Str(xei)))
+                                    output.Write(vbCrLf & "G03 X" & Trim(Str(nx)) & " Y" & Trim(Str(ny)) & " I" & Trim(Str(afterx)) & " J" & Trim(Str(aftery)) & " Z#50 F" & Trim(Str(xei)))
                                     feedflag = 0
                                 Else
-                                    output.Write(Chr(13) & Chr(10) & "G03 X" & Trim(Str(nx)) & " Y" & Trim(Str(ny)) & " I" & Trim(Str(afterx)) & " J" & Trim(Str(aftery)) & " Z#50")
+                                    output.Write(vbCrLf & "G03 X" & Trim(Str(nx)) & " Y" & Trim(Str(ny)) & " I" & Trim(Str(afterx)) & " J" & Trim(Str(aftery)) & " Z#50")
                                 End If
                             End If
                             orgx = nx
